@@ -1,0 +1,58 @@
+Public Class SouthVowel
+    Inherits Vowel
+
+    Sub New(ByVal code As Char, ByVal openVowel As Boolean)
+        MyBase.New(code, openVowel)
+    End Sub
+
+    ''' <summary>
+    ''' Shares the VOWEL slot with the other vowel kinds and leaves the state at SOUTH_VOWEL for the
+    ''' next graph check.
+    ''' </summary>
+    Public Overrides Function detectTerminator(ByRef buffer As KhmerScript(), ByRef currentState As Integer, ByVal index As Long, ByVal terminatorGraph As Boolean(,)) As Long
+        Try
+            ' In an empty cluster the south vowel is always taken and index + 1 is returned.
+            If currentState = -1 Then
+                buffer(KCCBufferInfo.VOWEL) = Me
+                currentState = TerminatorGraphInfo.SOUTH_VOWEL
+                Return index + 1
+            End If
+
+            ' If the graph disallows a south vowel after the current state, the vowel is left for
+            ' the next cluster.
+            If isTerminator(terminatorGraph, currentState) Then
+                Return index
+            End If
+
+            ' A vowel of any position already in the slot makes this one end the cluster.
+            If buffer(KCCBufferInfo.VOWEL) Is Nothing Then
+                buffer(KCCBufferInfo.VOWEL) = Me
+                currentState = TerminatorGraphInfo.SOUTH_VOWEL
+                Return index + 1
+            Else
+                Return index
+            End If
+
+        Catch ex As Exception
+            Throw New Exception(ex.Message)
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Reads column SOUTH_VOWEL (4) of the current state's row. False there means the cluster ends.
+    ''' </summary>
+    Protected Overloads Function isTerminator(ByVal terminatorGraph As Boolean(,), ByVal currentState As Integer) As Boolean
+
+        Try
+            If terminatorGraph(currentState, TerminatorGraphInfo.SOUTH_VOWEL) Then
+                Return False
+            Else
+                Return True
+            End If
+        Catch ex As Exception
+            Throw New Exception(ex.Message)
+        End Try
+
+    End Function
+
+End Class
