@@ -9,6 +9,27 @@ Public Class ReaderEngine
     ''' runs, since that method only adds to it and would throw on Nothing.
     ''' </summary>
     Public dico As Hashtable
+
+    ''' <summary>
+    ''' Loads the table: checks the header, then hands every line that is neither blank nor a
+    ''' comment (starting with #) to initializeDictionary.
+    ''' </summary>
+    Public Sub New(ByVal fileName As String)
+        Try
+            dico = New Hashtable
+            If Not checkHeader(fileName) Then
+                Throw New Exception(fileName & " is not a character table: the header line is missing")
+            End If
+            For Each line As String In File.ReadAllLines(fileName, System.Text.Encoding.UTF8)
+                If line.Trim() <> "" AndAlso Not line.Trim().StartsWith("#") Then
+                    initializeDictionary(line)
+                End If
+            Next
+        Catch ex As Exception
+            Throw New Exception(ex.Message)
+        End Try
+    End Sub
+
     ''' <summary>
     ''' Scans the file line by line for the fixed header line. Returns True only if that line is
     ''' found; an empty file or a file without it returns False.
