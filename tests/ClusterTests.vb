@@ -60,8 +60,10 @@ Public Class ClusterTests
         Assert.Equal(3, Take(New KhmerScript(KCCBufferInfo.SIZE - 1) {}, NewGraph(), ka, sign, sign, sign))
         ' A second joiner of either kind.
         Assert.Equal(2, Take(New KhmerScript(KCCBufferInfo.SIZE - 1) {}, NewGraph(), ka, New ZWJ(ChrW(8205)), New ZWNJ(ChrW(8204))))
-        ' A second base.
-        Assert.Equal(1, Take(New KhmerScript(KCCBufferInfo.SIZE - 1) {}, NewGraph(), New IndependentVowel("ឥ"c, 0, "ឥ"), ka))
+        ' A second base, even where the graph lets it follow.
+        Dim graph = NewGraph()
+        graph(TerminatorGraphInfo.CONSONANT, TerminatorGraphInfo.INDEPENDENT_VOWEL) = True
+        Assert.Equal(1, Take(New KhmerScript(KCCBufferInfo.SIZE - 1) {}, graph, ka, New IndependentVowel("ឥ"c, 0, "អិ")))
     End Sub
 
     <Fact>
