@@ -21,7 +21,8 @@ Public Class ReaderEngine
                 Throw New Exception(fileName & " is not a character table: the header line is missing")
             End If
             For Each line As String In File.ReadAllLines(fileName, System.Text.Encoding.UTF8)
-                If line.Trim() <> "" AndAlso Not line.Trim().StartsWith("#") Then
+                Dim trimmed As String = line.Trim()
+                If trimmed <> "" AndAlso Not trimmed.StartsWith("#") Then
                     initializeDictionary(line)
                 End If
             Next
