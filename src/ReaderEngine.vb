@@ -36,7 +36,7 @@ Public Class ReaderEngine
     ''' found; an empty file or a file without it returns False.
     ''' </summary>
     Public Function checkHeader(ByVal fileName As String) As Boolean
-        Dim fileRead As System.IO.StreamReader
+        Dim fileRead As System.IO.StreamReader = Nothing
         Dim buffer As String = ""
 
         Try
@@ -71,6 +71,8 @@ Public Class ReaderEngine
 
         Catch ex As Exception
             Throw New Exception(ex.Message)
+        Finally
+            If fileRead IsNot Nothing Then fileRead.Close()
         End Try
     End Function
 
