@@ -28,11 +28,11 @@ Public Class ClusterTests
     <Fact>
     Public Sub ClusterTakesConsonantSubscriptVowelAndSign()
         Dim buffer(KCCBufferInfo.SIZE - 1) As KhmerScript
-        Dim ka As New Consonant("ក"c, 0, 0, False, False, KhmerTypeset.C_SOUTH_SUBSCRIPT)
+        Dim ka As New Consonant("ក"c, KhmerTypeset.VOWELSOUND_A, 0, False, False, KhmerTypeset.C_SOUTH_SUBSCRIPT)
         Dim sub1 As New SouthSubscript("ត"c)
         Dim aa As New EastVowel("ា"c, False)
         Dim nikahit As New VariousSign("ំ"c, False)
-        Dim next1 As New Consonant("ម"c, 1, 0, False, True, KhmerTypeset.C_SOUTH_SUBSCRIPT)
+        Dim next1 As New Consonant("ម"c, KhmerTypeset.VOWELSOUND_O, 0, False, True, KhmerTypeset.C_SOUTH_SUBSCRIPT)
         Assert.Equal(4, Take(buffer, NewGraph(), ka, sub1, aa, nikahit, next1))
         Assert.Same(ka, buffer(KCCBufferInfo.CONSONANT))
         Assert.Same(sub1, buffer(KCCBufferInfo.SUB_SCRIPT1))
@@ -45,13 +45,13 @@ Public Class ClusterTests
         Dim buffer(KCCBufferInfo.SIZE - 1) As KhmerScript
         Dim graph = NewGraph()
         graph(TerminatorGraphInfo.CONSONANT, TerminatorGraphInfo.NORTH_VOWEL) = False
-        Assert.Equal(1, Take(buffer, graph, New Consonant("ក"c, 0, 0, False, False, 1), New NorthVowel("ិ"c, False)))
+        Assert.Equal(1, Take(buffer, graph, New Consonant("ក"c, KhmerTypeset.VOWELSOUND_A, 0, False, False, KhmerTypeset.C_SOUTH_SUBSCRIPT), New NorthVowel("ិ"c, False)))
         Assert.Null(buffer(KCCBufferInfo.VOWEL))
     End Sub
 
     <Fact>
     Public Sub FilledSlotEndsTheCluster()
-        Dim ka As New Consonant("ក"c, 0, 0, False, False, 1)
+        Dim ka As New Consonant("ក"c, KhmerTypeset.VOWELSOUND_A, 0, False, False, KhmerTypeset.C_SOUTH_SUBSCRIPT)
         Dim sign As New VariousSign("ះ"c, False)
         ' A second vowel of another position.
         Assert.Equal(2, Take(New KhmerScript(KCCBufferInfo.SIZE - 1) {}, NewGraph(), ka, New WestVowel("េ"c, False), New EastVowel("ា"c, False)))
@@ -63,12 +63,12 @@ Public Class ClusterTests
         ' A second base, even where the graph lets it follow.
         Dim graph = NewGraph()
         graph(TerminatorGraphInfo.CONSONANT, TerminatorGraphInfo.INDEPENDENT_VOWEL) = True
-        Assert.Equal(1, Take(New KhmerScript(KCCBufferInfo.SIZE - 1) {}, graph, ka, New IndependentVowel("ឥ"c, 0, "អិ")))
+        Assert.Equal(1, Take(New KhmerScript(KCCBufferInfo.SIZE - 1) {}, graph, ka, New IndependentVowel("ឥ"c, KhmerTypeset.VOWELSOUND_A, "អិ")))
     End Sub
 
     <Fact>
     Public Sub SubscriptSlotsDependOnTheVowel()
-        Dim ka As New Consonant("ក"c, 0, 0, False, False, 1)
+        Dim ka As New Consonant("ក"c, KhmerTypeset.VOWELSOUND_A, 0, False, False, KhmerTypeset.C_SOUTH_SUBSCRIPT)
         Dim vowel As New NorthVowel("ិ"c, False)
         For Each make As Func(Of Char, KhmerScript) In New Func(Of Char, KhmerScript)() {Function(c As Char) New SouthSubscript(c), Function(c As Char) New EastSubscript(c)}
             Dim buffer(KCCBufferInfo.SIZE - 1) As KhmerScript
@@ -88,7 +88,7 @@ Public Class ClusterTests
 
     <Fact>
     Public Sub DelimiterAndIndependentScriptStandAlone()
-        Dim ka As New Consonant("ក"c, 0, 0, False, False, 1)
+        Dim ka As New Consonant("ក"c, KhmerTypeset.VOWELSOUND_A, 0, False, False, KhmerTypeset.C_SOUTH_SUBSCRIPT)
         For Each alone As KhmerScript In {New Delimiter("។"c), New IndependentScript("១"c)}
             Dim buffer(KCCBufferInfo.SIZE - 1) As KhmerScript
             Assert.Equal(1, Take(buffer, NewGraph(), alone, New NorthVowel("ិ"c, False)))
